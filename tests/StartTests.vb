@@ -1,4 +1,33 @@
+Imports TelreMex.My
+
 Public Class StartTests
+
+    <Fact>
+    Public Sub SettingsFileWrittenBySaveIniIsReadBackIntoTheForms()
+        Dim f1 = MyProject.Forms.Form1
+        Dim fo = MyProject.Forms.Form_Options
+        Load_INI()
+        f1.tkbar_Zoom.Value = 150
+        f1.tkbar_Transparency.Value = 30
+        f1.cmb_ComPort.Text = "/tmp/ttyTest"
+        fo.NumericUpDown_Enable.Value = 40
+        fo.NumericUpDown_FirstID.Value = 3
+        fo.txt_SerialNumberPassword.Text = "pw"
+        Save_INI()
+        f1.tkbar_Zoom.Value = 100
+        f1.tkbar_Transparency.Value = 0
+        f1.cmb_ComPort.Text = ""
+        fo.NumericUpDown_Enable.Value = 55
+        fo.NumericUpDown_FirstID.Value = 1
+        fo.txt_SerialNumberPassword.Text = ""
+        Load_INI()
+        Assert.Equal(150, f1.tkbar_Zoom.Value)
+        Assert.Equal(30, f1.tkbar_Transparency.Value)
+        Assert.Equal("/tmp/ttyTest", f1.cmb_ComPort.Text)
+        Assert.Equal(40D, fo.NumericUpDown_Enable.Value)
+        Assert.Equal(3D, fo.NumericUpDown_FirstID.Value)
+        Assert.Equal("pw", fo.txt_SerialNumberPassword.Text)
+    End Sub
 
     <Fact>
     Public Sub SettingsLinesReachTheirVariables()
