@@ -47,8 +47,10 @@ Public Class Form1
     ''' folder beside the program, Escape does nothing.
     ''' </summary>
     Friend Sub AskForCommandsFile()
-        Form_Input.Prompt = "No commands file was found. Select one in the ""Files"" folder."
+        Form_Input.Prompt = "No commands file was found."
         Form_Input.ShowDialog(Me)
+        ' Under Mono a dialog that hides instead of closing leaves the other windows disabled.
+        For Each f As Form In Application.OpenForms : f.Enabled = True : Next
         Select Case Form_Input.SelectedInput
             Case "Select" : LoadCommandsFile()
             Case "OpenFolder"

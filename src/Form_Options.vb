@@ -369,7 +369,7 @@ Public Class Form_Options
         My.Computer.Audio.Play(My.Resources.success, AudioPlayMode.Background)
     End Sub
 
-    Private Sub chk_SendResetCommand_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chk_SendResetCommand.CheckedChanged
+    Private Sub chk_SendResetCommand_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chk_SendResetCommand.Click
         Dim C1 As Color = chk_SendResetCommand.BackColor
         chk_SendResetCommand.BackColor = Color.Orange
         ' Write protection is turned off only around the reset.
