@@ -29,6 +29,24 @@ Public Class StartTests
         Assert.Equal("pw", fo.txt_SerialNumberPassword.Text)
     End Sub
 
+    ''' <summary>
+    ''' Another program (the slots tool, in its own process) and the program share the slots.
+    ''' </summary>
+    <Fact>
+    Public Sub ASlotWrittenByOneProgramIsReadByAnother()
+        Dim tool As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/SlotsTool/bin/Debug/net48/SlotsTool.exe"))
+        Dim run = Function(args As String)
+                      Dim p = Process.Start(New ProcessStartInfo("mono", """" & tool & """ " & args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                      Dim o As String = p.StandardOutput.ReadToEnd
+                      p.WaitForExit()
+                      Return o.Trim
+                  End Function
+        run("321 12.5")
+        Assert.Equal(12.5F, Slots.ReadSlot(321))
+        Slots.WriteSlot(321, -7.25F)
+        Assert.Equal("-7.25", run("321"))
+    End Sub
+
     <Fact>
     Public Sub SettingsLinesReachTheirVariables()
         ReinitTransferLists({"stepsperunit 5 2.5", "stepsperunit 6 3 4", "mirror 7 100", "looptimemillisec 5",
