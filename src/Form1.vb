@@ -141,6 +141,10 @@ Public Class Form1
         cmb_ComSpeed.Text = s
     End Sub
 
+    Private Sub RTB_TextChanged(sender As Object, e As System.EventArgs) Handles RTB.TextChanged
+        If EventsAreEnabled Then FillComSpeeds()
+    End Sub
+
     ''' <summary>
     ''' While connected, a new speed is first written to the "baudrateregister" register of every
     ''' motor, as its position in the "baudrates" list, then the port is reopened at that speed.

@@ -178,14 +178,16 @@ Public Class MyRichTextBox
     ''' transfer list is rebuilt from the new lines.
     ''' </summary>
     Protected Overrides Sub OnTextChanged(e As EventArgs)
+        If Not (Coloring Or Not PaintEventEnabled Or Text = OldText) Then
+            History.Add(OldText)
+            OldText = Text
+            ColorAllLines()
+            ShowLinesCount()
+            RTB_Lines = Lines
+            ReinitTransferLists(RTB_Lines)
+        End If
+        ' Raised after the new lines are parsed, so the event sees their settings.
         MyBase.OnTextChanged(e)
-        If Coloring Or Not PaintEventEnabled Or Text = OldText Then Exit Sub
-        History.Add(OldText)
-        OldText = Text
-        ColorAllLines()
-        ShowLinesCount()
-        RTB_Lines = Lines
-        ReinitTransferLists(RTB_Lines)
     End Sub
 
     ''' <summary>
