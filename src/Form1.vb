@@ -13,6 +13,8 @@ Public Class Form1
         FilesPath = Pribevel.PlatformAdjustedFileName(Application.StartupPath & "\Files", "")
         Form_Options.InitPanels()
         Form_Options.FillVoiceList()
+        ' "No voice" until the settings file says otherwise.
+        Form_Options.SetVoiceIndex(0)
         Load_INI()
         ' Form_Input keeps its loaded position until it is shown and moved.
         Form_Input.FormInputLocation = Form_Input.Location
