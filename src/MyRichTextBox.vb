@@ -180,11 +180,7 @@ Public Class MyRichTextBox
     Protected Overrides Sub OnTextChanged(e As EventArgs)
         If Not (Coloring Or Not PaintEventEnabled Or Text = OldText) Then
             History.Add(OldText)
-            OldText = Text
-            ColorAllLines()
-            ShowLinesCount()
-            RTB_Lines = Lines
-            ReinitTransferLists(RTB_Lines)
+            TextTakesEffect()
         End If
         ' Raised after the new lines are parsed, so the event sees their settings.
         MyBase.OnTextChanged(e)
@@ -202,13 +198,18 @@ Public Class MyRichTextBox
             History.RemoveAt(History.Count - 1)
             OldText = t
             Text = t
-            ColorAllLines()
-            ShowLinesCount()
-            RTB_Lines = Lines
-            ReinitTransferLists(RTB_Lines)
+            TextTakesEffect()
             Exit Sub
         End If
         MyBase.OnKeyDown(e)
+    End Sub
+
+    Private Sub TextTakesEffect()
+        OldText = Text
+        ColorAllLines()
+        ShowLinesCount()
+        RTB_Lines = Lines
+        ReinitTransferLists(RTB_Lines)
     End Sub
 
 #End Region
