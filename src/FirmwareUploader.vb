@@ -20,11 +20,11 @@ Module FirmwareUploader
         Dim Why As String = ""
         Dim Pages As SortedDictionary(Of Long, Byte()) = ReadHexPages(FirmwareFilePathAndName, Why)
         If Pages Is Nothing Then
-            Form_Options.WriteLineToTextBox("Stopped, nothing sent: " & Why)
+            Form_Options.WriteLineToTextBox("Stopped, no page sent: " & Why)
             Exit Sub
         End If
         If Not COM_IsOpened() Then
-            Form_Options.WriteLineToTextBox("Stopped, nothing sent: the serial port is not open")
+            Form_Options.WriteLineToTextBox("Stopped, no page sent: the serial port is not open")
             Exit Sub
         End If
         Form_Options.WriteLineToTextBox(Why & " bytes in " & Pages.Count.ToString & " pages of " &

@@ -37,8 +37,9 @@ Public Class Form1
 
     Private Sub Form1_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Timer1.Stop()
-        Save_INI()
+        ' The commands file first: it gives a new text its name, which the settings then keep.
         SaveCommandsFile()
+        Save_INI()
         FastTimer_Stop()
         COM_Close()
         CloseAllSpeechObjects()
@@ -96,6 +97,12 @@ Public Class Form1
     End Sub
 
     Private Sub tkbar_Zoom_ValueChanged(sender As Object, e As System.EventArgs) Handles tkbar_Zoom.ValueChanged
+        ' Mono's RichTextBox only stores ZoomFactor: there the font size follows it, and the text
+        ' gets its colors again, which the new font drops.
+        If Not Pribevel.OperatingSystemIsWindows Then
+            RTB.Font = New Font(RTB.Font.FontFamily, RTB.Font.Size * tkbar_Zoom.Value / 100.0F / RTB.ZoomFactor, RTB.Font.Style)
+            RTB.ColorAllLines()
+        End If
         RTB.ZoomFactor = tkbar_Zoom.Value / 100.0F
         If EventsAreEnabled Then Save_INI()
     End Sub
@@ -116,11 +123,11 @@ Public Class Form1
     ''' <summary>
     ''' Connected: the port is opened at the chosen speed and the fast thread exchanges the
     ''' transfer list. Not connected: the thread is stopped and the port closed, so that others
-    ''' (the firmware upload) have it to themselves.
+    ''' (the firmware upload) have it to themselves. OpenPort False only shows a lost port.
     ''' </summary>
-    Friend Sub UpdateConnectionState()
+    Friend Sub UpdateConnectionState(Optional ByVal OpenPort As Boolean = True)
         If ConnectionEnabled Then
-            If Not COM_IsOpened() Then COM_Open(cmb_ComPort.Text, StringToInt32(cmb_ComSpeed.Text))
+            If OpenPort And Not COM_IsOpened() Then COM_Open(cmb_ComPort.Text, StringToInt32(cmb_ComSpeed.Text))
             FastTimer_Start()
         Else
             FastTimer_Stop()
@@ -200,8 +207,8 @@ Public Class Form1
                 cmb_ComPort.Text = s
             End If
         End If
-        ' A lost port is opened again.
-        If chk_Reconnect.Checked And ConnectionEnabled And Not COM_IsOpened() Then UpdateConnectionState()
+        ' A lost port is opened again with Reconnect, else the button shows that it is lost.
+        If ConnectionEnabled And Not COM_IsOpened() And (chk_Reconnect.Checked Or chk_Connect.Checked) Then UpdateConnectionState(chk_Reconnect.Checked)
     End Sub
 
 #End Region

@@ -132,11 +132,24 @@ Public Class Form_Options
     End Sub
 
     Private Sub chk_SetID_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_SetID.Click
+        TakeTypedNumbers(NumericUpDown_Enable, NumericUpDown_Address, NumericUpDown_Identifier)
         RS485_SetDeviceIdentifier(NumericUpDown_Enable.Value, NumericUpDown_Address.Value, NumericUpDown_Identifier.Value)
         ' The transfer lists are rebuilt from Form1's text after the identifier changes.
         RTB_Lines = Form1.RTB.Lines
         ReinitTransferLists(RTB_Lines)
         chk_SetID.Checked = False
+    End Sub
+
+    ''' <summary>
+    ''' Under Mono a number typed into a box reaches its Value only when the box loses the focus,
+    ''' so the numbers shown are taken into the values before these are read.
+    ''' </summary>
+    Private Sub TakeTypedNumbers(ByVal ParamArray boxes() As NumericUpDown)
+        If Pribevel.OperatingSystemIsWindows Then Exit Sub
+        Dim v As Decimal
+        For Each b As NumericUpDown In boxes
+            If Decimal.TryParse(b.Text, v) Then b.Value = Math.Max(b.Minimum, Math.Min(b.Maximum, v))
+        Next
     End Sub
 
 #End Region
@@ -167,6 +180,7 @@ Public Class Form_Options
     ''' </summary>
     Private Sub CheckBox_IDsettingSequence_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox_IDsettingSequence.Click
         If CheckBox_IDsettingSequence.Checked = False Then
+            TakeTypedNumbers(NumericUpDown_FirstID, NumericUpDown_LastID)
             StartMultipleID_Sequence()
             CheckBox_IDsettingSequence.Checked = True
         Else

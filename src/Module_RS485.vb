@@ -170,16 +170,16 @@ Module Module_RS485
 
     ''' <summary>
     ''' Reading: D01 / D12 = a reading that wraps round, unwrapped: over the whole range of its
-    ''' NumBytes (D01) or over 12 bits, 0..4095 (D12). Mod_OldValue(address) keeps the last reading,
-    ''' Mod_Accumulator(address) counts the wraps (a jump of more than half the range), both start
-    ''' again with the first reading of a new row. Then M = MirrorValues(address) minus the steps,
+    ''' NumBytes (D01) or over 12 bits, 0..4095 (D12). Each motor is unwrapped on its own:
+    ''' Mod_OldValue(device) keeps its last reading, Mod_Accumulator(device) counts the wraps (a
+    ''' jump of more than half the range), both start again with the first reading of a new row. Then M = MirrorValues(address) minus the steps,
     ''' then U = / StepsPerUnits_Receive(address) (a factor 0 leaves the value unscaled).
     ''' </summary>
     Private Function StepsToValue(ByVal td As TransferData, ByVal steps As Long) As Single
         Dim v As Single = steps
         Dim range As Single = If(HasOption(td, "D12"), 4096, If(HasOption(td, "D01"), CSng(2 ^ (8 * td.NumBytes)), 0))
         If range > 0 Then
-            Dim a As Byte = td.Address
+            Dim a As Byte = td.Device
             ' OldValue of a reading row is used only to mark its first reading.
             If td.OldValue = -2147483647 Then Mod_OldValue(a) = v : Mod_Accumulator(a) = 0 : td.OldValue = 0
             If v - Mod_OldValue(a) < -range / 2 Then Mod_Accumulator(a) += 1

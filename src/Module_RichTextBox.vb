@@ -222,7 +222,7 @@ Module Module_RichTextBox
         Return False
     End Function
 
-    Private Function ValidSlotNumbers(ByVal s1 As String) As Boolean
+    Friend Function ValidSlotNumbers(ByVal s1 As String) As Boolean
         ' The length test runs first, so "0999" fails even though its value is in range.
         If s1.Length > 3 Then Return False
         Dim v1 As Integer = CInt(Val(s1))

@@ -415,7 +415,7 @@ Module Module_SaveLoad
         d.DefaultExt = ".txt"
         d.AddExtension = True
         d.FileName = System.IO.Path.GetFileName(CommandsFileName)
-        d.Filter = "Text file (*.txt)|*txt"
+        d.Filter = "Text file (*.txt)|*.txt"
         Directory.CreateDirectory(d.InitialDirectory)
         If d.ShowDialog = Windows.Forms.DialogResult.OK Then
             RTB_Lines = Form1.RTB.Lines

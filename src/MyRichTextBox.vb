@@ -14,6 +14,7 @@ Public Class MyRichTextBox
     Private History As New List(Of String)
     Private OldText As String = ""
     Private Coloring As Boolean
+    Private Undoing As Boolean
     Private m_PaintEventEnabled As Boolean = True
 
     ''' <summary>
@@ -104,8 +105,8 @@ Public Class MyRichTextBox
                 Select Case lx(0)
                     Case "stepsperunit", "stepsperdegree", "stepspermm"
                         valid = IsNumeric(lx(1)) AndAlso IsNumeric(lx(2)) AndAlso IsNumeric(lx(3)) AndAlso Val(lx(1)) >= 0 AndAlso Val(lx(1)) <= 255
-                    Case "fps" : valid = lx(1) = "to" And lx(2) = "slot" And IsNumeric(lx(3))
-                    Case "slot" : valid = IsNumeric(lx(1)) And lx(2) = "to" And lx(3) = "enable"
+                    Case "fps" : valid = lx(1) = "to" And lx(2) = "slot" And IsNumeric(lx(3)) AndAlso ValidSlotNumbers(lx(3))
+                    Case "slot" : valid = IsNumeric(lx(1)) And lx(2) = "to" And lx(3) = "enable" AndAlso ValidSlotNumbers(lx(1))
                 End Select
             Case 5, 6, 7
                 settings = False
@@ -179,7 +180,7 @@ Public Class MyRichTextBox
     ''' </summary>
     Protected Overrides Sub OnTextChanged(e As EventArgs)
         If Not (Coloring Or Not PaintEventEnabled Or Text = OldText) Then
-            History.Add(OldText)
+            If Not Undoing Then History.Add(OldText)
             TextTakesEffect()
         End If
         ' Raised after the new lines are parsed, so the event sees their settings.
@@ -196,9 +197,10 @@ Public Class MyRichTextBox
             If History.Count = 0 Then Exit Sub
             Dim t As String = History(History.Count - 1)
             History.RemoveAt(History.Count - 1)
-            OldText = t
+            ' OnTextChanged makes the text take effect before the event, without a new step.
+            Undoing = True
             Text = t
-            TextTakesEffect()
+            Undoing = False
             Exit Sub
         End If
         MyBase.OnKeyDown(e)

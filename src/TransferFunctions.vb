@@ -150,8 +150,12 @@ Module TransferFunctions
         ActualSection = 0
         ' Reset so that only a disablereturnpackets line in the current text turns it on.
         DisableReturnPackets = False     ' possible override of driver parameter
-        ' ReDim without Preserve sets every send factor back to 0 before the lines are read.
+        ' ReDim without Preserve sets every factor and mirror value back to 0 before the lines
+        ' are read, and the loop time goes back to its default.
         ReDim StepsPerUnits_Send(256)
+        ReDim StepsPerUnits_Receive(255)
+        ReDim MirrorValues(255)
+        LoopTimeMillisec = 1
         SlotToEnable = -1
         SlotForFPS = -1
 
@@ -241,8 +245,8 @@ Module TransferFunctions
                     End Select
                 Case 4
                     Select Case lx(0)
-                        Case "fps" : If lx(1) = "to" And lx(2) = "slot" And IsNumeric(lx(3)) Then SlotForFPS = DecodeSlot(lx(3))
-                        Case "slot" : If IsNumeric(lx(1)) And lx(2) = "to" And lx(3) = "enable" Then SlotToEnable = DecodeSlot(lx(1))
+                        Case "fps" : If lx(1) = "to" And lx(2) = "slot" And IsNumeric(lx(3)) AndAlso ValidSlotNumbers(lx(3)) Then SlotForFPS = DecodeSlot(lx(3))
+                        Case "slot" : If IsNumeric(lx(1)) And lx(2) = "to" And lx(3) = "enable" AndAlso ValidSlotNumbers(lx(1)) Then SlotToEnable = DecodeSlot(lx(1))
                     End Select
                 Case 5
 
