@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports TelreMex.My
 
@@ -55,6 +56,64 @@ Public Class EditorTests
         LoadFile()
         Assert.Equal(lines, MyProject.Forms.Form1.RTB.Lines)
         Assert.Equal(lines, File.ReadAllLines(full, System.Text.Encoding.Unicode))
+    End Sub
+
+    <Fact>
+    Public Sub CtrlZTakesEffectBeforeTheSpeedListFollowsTheText()
+        WriteCommandsFile("UndoTest.txt", "baudrates ""1m 500k""")
+        LoadFile()
+        Dim f1 = MyProject.Forms.Form1
+        EventsAreEnabled = True
+        Try
+            f1.RTB.Text = "baudrates ""1m 500"""
+            Assert.Equal(8, f1.cmb_ComSpeed.Items.Count)
+            GetType(MyRichTextBox).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f1.RTB, {New KeyEventArgs(Keys.Control Or Keys.Z)})
+            Assert.Equal("baudrates ""1m 500k""", f1.RTB.Text)
+            Assert.Equal({"1000000", "500000"}, f1.cmb_ComSpeed.Items.Cast(Of String))
+        Finally
+            EventsAreEnabled = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ZoomScalesTheTextAndKeepsItsColors()
+        WriteCommandsFile("ZoomTest.txt", "slot 5 to dxp1")
+        LoadFile()
+        Dim f1 = MyProject.Forms.Form1
+        f1.tkbar_Zoom.Value = 100
+        Dim size As Single = f1.RTB.Font.Size
+        f1.tkbar_Zoom.Value = 200
+        Assert.Equal(size * 2, f1.RTB.Font.Size)
+        Assert.Equal(f1.RTB.InvalidColor, ColorAt(f1.RTB, 0, 0))
+        f1.tkbar_Zoom.Value = 100
+        Assert.Equal(size, f1.RTB.Font.Size)
+    End Sub
+
+    ''' <summary>
+    ''' Closing saves a text that has no file yet as TestFile1.txt, which the settings then keep.
+    ''' </summary>
+    <Fact>
+    Public Sub ClosingKeepsTheNameOfANewCommandsFile()
+        File.Delete(WriteCommandsFile("TestFile1.txt", "x"))
+        Load_INI()
+        CommandsFileName = ""
+        MyProject.Forms.Form1.RTB.Lines = {"end"}
+        GetType(Form1).GetMethod("Form1_FormClosing", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MyProject.Forms.Form1, {Nothing, New FormClosingEventArgs(CloseReason.UserClosing, False)})
+        Assert.Equal({"end"}, File.ReadAllLines(Path.Combine(FilesPath, "TestFile1.txt")))
+        Assert.Contains(File.ReadAllLines(Path.Combine(Application.StartupPath, "TelreMex_INI.txt")), Function(l) l.StartsWith("CommandsFile=") And l.EndsWith("TestFile1.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub AnOutOfRangeSlotOnFpsOrEnableLinesDoesNothing()
+        Dim rtb = MyProject.Forms.Form1.RTB
+        ReinitTransferLists({"fps to slot 9010", "slot 1200 to enable"})
+        Assert.Equal(-1, SlotForFPS)
+        Assert.Equal(-1, SlotToEnable)
+        Assert.Equal(rtb.InvalidColor, rtb.LineColor("fps to slot 9010"))
+        Assert.Equal(rtb.InvalidColor, rtb.LineColor("slot 1200 to enable"))
+        ReinitTransferLists({"fps to slot 900", "slot 12 to enable"})
+        Assert.Equal(900, SlotForFPS)
+        Assert.Equal(12, SlotToEnable)
     End Sub
 
     <Fact>

@@ -93,6 +93,12 @@ Public Class FirmwareTests
         ' A bad checksum, a bad record or a missing end of file record gives nothing.
         Assert.Null(ReadHex(why, Rec(0, 0, 1, 2), ":0100000001FF", Rec(1, 0)))
         Assert.Equal("line 2: bad checksum", why)
+        ' The upload stops on it before any page, and its log says so.
+        FirmwareFilePathAndName = Path.GetTempFileName
+        File.WriteAllLines(FirmwareFilePathAndName, {Rec(0, 0, 1, 2), ":0100000001FF", Rec(1, 0)})
+        FirmwareUploader.FirmwareUpload()
+        Assert.Contains("Stopped, no page sent: line 2: bad checksum", TelreMex.My.MyProject.Forms.Form_Options.TextBox1.Text)
+        File.Delete(FirmwareFilePathAndName)
         Assert.Null(ReadHex(why, Rec(0, 0, 1, 2), ":02000000010", Rec(1, 0)))
         Assert.Equal("line 2: bad record", why)
         Assert.Null(ReadHex(why, Rec(7, 0, 1), Rec(1, 0)))

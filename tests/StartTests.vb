@@ -47,6 +47,31 @@ Public Class StartTests
         Assert.Equal("-7.25", run("321"))
     End Sub
 
+    ''' <summary>
+    ''' Without Reconnect a lost port is not opened again (a file here would open) and the button
+    ''' shows that it is lost.
+    ''' </summary>
+    <Fact>
+    Public Sub ALostPortIsShownWithoutReconnect()
+        Dim f1 = MyProject.Forms.Form1
+        ReinitTransferLists({})
+        f1.cmb_ComPort.Text = Path.GetTempFileName
+        f1.chk_Reconnect.Checked = False
+        f1.chk_Connect.Checked = True : f1.chk_Connect.Text = "CONNECTED"
+        ConnectionEnabled = True
+        Try
+            GetType(Form1).GetMethod("Timer1_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f1, {Nothing, EventArgs.Empty})
+            Assert.Equal("NO PORT", f1.chk_Connect.Text)
+            Assert.False(COM_IsOpened())
+        Finally
+            ConnectionEnabled = False
+            f1.UpdateConnectionState()
+            File.Delete(f1.cmb_ComPort.Text)
+            ' The bus tests run ReadWriteRegisters themselves, which the stopped thread's flag ends.
+            StopThreadFlag = False
+        End Try
+    End Sub
+
     <Fact>
     Public Sub SettingsLinesReachTheirVariables()
         ReinitTransferLists({"stepsperunit 5 2.5", "stepsperunit 6 3 4", "mirror 7 100", "looptimemillisec 5",
@@ -58,6 +83,11 @@ Public Class StartTests
         Assert.Equal(100.0F, MirrorValues(7))
         Assert.Equal({1000000, 500000}, BaudRates)
         Assert.True(DisableReturnPackets)
+        ' A text without them: only its own lines count, the rest start from their defaults.
+        ReinitTransferLists({"dxp1 1 5-2 to slot 24 u"})
+        Assert.Equal(0.0F, StepsPerUnits_Receive(6))
+        Assert.Equal(0.0F, MirrorValues(7))
+        Assert.Equal(1, GetType(TransferFunctions).GetField("LoopTimeMillisec", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
     End Sub
 
 End Class
