@@ -172,8 +172,9 @@ Module Module_RS485
     ''' Reading: D01 / D12 = a reading that wraps round, unwrapped: over the whole range of its
     ''' NumBytes (D01) or over 12 bits, 0..4095 (D12). Each motor is unwrapped on its own:
     ''' Mod_OldValue(device) keeps its last reading, Mod_Accumulator(device) counts the wraps (a
-    ''' jump of more than half the range), both start again with the first reading of a new row. Then M = MirrorValues(address) minus the steps,
-    ''' then U = / StepsPerUnits_Receive(address) (a factor 0 leaves the value unscaled).
+    ''' jump of more than half the range), both start again with the first reading of a new row.
+    ''' Then M = MirrorValues(address) minus the steps, then U = / StepsPerUnits_Receive(address)
+    ''' (a factor 0 leaves the value unscaled).
     ''' </summary>
     Private Function StepsToValue(ByVal td As TransferData, ByVal steps As Long) As Single
         Dim v As Single = steps
