@@ -9,7 +9,7 @@ Module Module_SaveLoad
     Friend FormOptions_VisibleAtStart As Boolean
     Friend FormOptions_PositionX As Integer
     Friend FormOptions_PositionY As Integer
-    Friend FirmwareFilePathAndName As String
+    Friend FirmwareFilePathAndName As String = ""
     Friend ConnectionEnabled As Boolean
 #End Region
     Friend GCI As Globalization.CultureInfo
