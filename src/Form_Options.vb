@@ -320,8 +320,9 @@ Public Class Form_Options
         DialogOpenFile.DefaultExt = ""
 
         ' The keys are queued before ShowDialog and are processed once the dialog is open and has
-        ' focus.
-        System.Windows.Forms.SendKeys.Send("+{TAB}+{TAB}" & DialogOpenFile.FileName & "{TAB}{TAB}")
+        ' focus. The name's characters that SendKeys reads as keys go in braces; Mono's SendKeys
+        ' takes no parentheses, brackets or braces in braces.
+        System.Windows.Forms.SendKeys.Send("+{TAB}+{TAB}" & System.Text.RegularExpressions.Regex.Replace(DialogOpenFile.FileName, If(Pribevel.OperatingSystemIsWindows, "[+^%~(){}[\]]", "[+^%~]"), "{$0}") & "{TAB}{TAB}")
         System.Windows.Forms.SendKeys.Send("{HOME}{END}")
 
         ' Se premuto OK salva il Path e il file scelti 

@@ -214,9 +214,9 @@ Module Module_RichTextBox
     ' Valid devices and slot numbers
     Private Function ValidDevice(ByVal s As String) As Boolean
         Dim v As Integer
-        ' Val reads only the leading number. CInt rounds ties to even, so "1.5" becomes device 2
-        ' and "2.5" also becomes 2.
-        v = CInt(Val(s))
+        ' Val reads only the leading number. StringToInt32 keeps it in the Integer range and
+        ' rounds ties to even, so "1.5" becomes device 2 and "2.5" also becomes 2.
+        v = StringToInt32(s)
         ' Devices 1 to 254 are valid; 0 and 255 are rejected.
         If (v > 0) And (v < 255) Then Return True
         Return False
@@ -263,14 +263,14 @@ Module Module_RichTextBox
         Return True
     End Function
     Private Function StringToBaudRate(ByVal s As String) As Integer
-        Dim v As Integer = StringToInt32(s)
+        Dim v As Long = StringToInt32(s)
         ' The suffix only multiplies what StringToInt32 returns, and only lowercase "k" and "m"
         ' are recognised. If StringToInt32 yields 250 for "250k", the result is 250000.
         If s.EndsWith("k") Then v = v * 1000
-        ' Integer multiplication is checked by default, so a number above 2147 with "m" throws
-        ' OverflowException instead of returning False.
+        ' The product is a Long and the result is kept in the Integer range, so a number above
+        ' 2147 with "m" fails ValidBaudRate instead of throwing.
         If s.EndsWith("m") Then v = v * 1000000
-        Return v
+        Return CInt(Math.Max(Integer.MinValue, Math.Min(Integer.MaxValue, v)))
     End Function
 
 

@@ -216,8 +216,6 @@ Module Module_SaveLoad
             SW.WriteLine(TabString("FormOptions_VisibleAtStart", Form_Options.Visible And (Form_Options.WindowState <> FormWindowState.Minimized)))
             SW.WriteLine(TabString("FormOptions_PositionX", Form_Options.Location.X))
             SW.WriteLine(TabString("FormOptions_PositionY", Form_Options.Location.Y))
-            If Form_Options.Location.X = 0 Or Form_Options.Location.Y = 0 Then Exit Sub
-
 
             R = GetFormRectangle(Form_Input)
             SW.WriteLine(TabString("Form_Input_Top", Form_Input.FormInputLocation.Y))
@@ -284,6 +282,8 @@ Module Module_SaveLoad
             My.Computer.FileSystem.DeleteFile(FileTemp)
 
         Catch
+            ' A failed write still releases the temporary file.
+            Try : SW?.Dispose() : Catch : End Try
         End Try
     End Sub
 
@@ -419,7 +419,8 @@ Module Module_SaveLoad
         Directory.CreateDirectory(d.InitialDirectory)
         If d.ShowDialog = Windows.Forms.DialogResult.OK Then
             RTB_Lines = Form1.RTB.Lines
-            IO.File.WriteAllLines(CommandsFileName, RTB_Lines, System.Text.Encoding.Unicode)
+            ' The text goes to the old file too, when there is one.
+            If FileExists(CommandsFileName) Then IO.File.WriteAllLines(CommandsFileName, RTB_Lines, System.Text.Encoding.Unicode)
             CommandsFileName = d.FileName
             IO.File.WriteAllLines(CommandsFileName, RTB_Lines, System.Text.Encoding.Unicode)
             Form1.GroupBox1.BackColor = Color.LemonChiffon
@@ -439,8 +440,9 @@ Module Module_SaveLoad
         d.Filter = "All files (*.*)|*.*"
         d.DefaultExt = ".txt"
         ' SendKeys only queues the keys. They are processed once ShowDialog runs the dialog's
-        ' message loop, so they reach the dialog.
-        SendKeys.Send("+{TAB}+{TAB}" & d.FileName & "{TAB}{TAB}")
+        ' message loop, so they reach the dialog. The name's characters that SendKeys reads as
+        ' keys go in braces; Mono's SendKeys takes no parentheses, brackets or braces in braces.
+        SendKeys.Send("+{TAB}+{TAB}" & System.Text.RegularExpressions.Regex.Replace(d.FileName, If(Pribevel.OperatingSystemIsWindows, "[+^%~(){}[\]]", "[+^%~]"), "{$0}") & "{TAB}{TAB}")
         SendKeys.Send("{HOME}{END}")
         Directory.CreateDirectory(d.InitialDirectory)
         If d.ShowDialog = Windows.Forms.DialogResult.OK Then

@@ -54,6 +54,9 @@ Module Module_SetMultipleID
     End Sub
 
     Friend Sub EndMultipleID_Sequence()
+        ' The fast thread ends its pass of Test_MotorID_Reply first and then idles, so it neither
+        ' polls nor sends an ID while the closing broadcasts are sent.
+        SyncLock StatusLock : Waiting_MotorID_Status = Waiting_MotorID_States.DoNothing : End SyncLock
         RS485_BroadcastSingleByte(TMOT_WorkingMode, 201) ' end 
         Thread.Sleep(50)
         RS485_BroadcastSingleByte(TMOT_WorkingMode, 0)
@@ -63,7 +66,6 @@ Module Module_SetMultipleID
         ' Cleared only after the closing broadcasts, so the fast thread does not resume register
         ' exchange while they are sent.
         FastTimer_Calls_MotorID_Reply = False
-        Waiting_MotorID_Status = Waiting_MotorID_States.DoNothing
         VoiceMessage(a.EndOfSelectionProcedure, 0)
         Form_Options.CheckBox_IDsettingSequence.Checked = False
         Form_Options.CheckBox_IDsettingSequence.BackColor = OldSetIDColor
@@ -80,6 +82,7 @@ Module Module_SetMultipleID
         EndOfSequence = 3
     End Enum
     Friend Waiting_MotorID_Status As Waiting_MotorID_States
+    Private ReadOnly StatusLock As New Object
 
 
     ''' <summary>
@@ -88,25 +91,27 @@ Module Module_SetMultipleID
     ''' handled here, so the thread idles until EndMultipleID_Sequence.
     ''' </summary>
     Friend Sub Test_MotorID_Reply()
-        Select Case Waiting_MotorID_Status
-            Case Waiting_MotorID_States.DoNothing
-            Case Waiting_MotorID_States.SendID
-                VoiceMessage(a.SelectWithMagnet, MotorID)
-                RS485_BroadcastSingleByte(TMOT_IDtolerance, IDsettingTolerance)
-                RS485_BroadcastSingleByte(TMOT_ID, MotorID)
-                Waiting_MotorID_Status = Waiting_MotorID_States.WaitResponse
-            Case Waiting_MotorID_States.WaitResponse
-                Dim answer = RS485_ReadSingleByte(MotorID, TMOT_ID)
-                ' Any other reply keeps the state at WaitResponse, so the same motor is polled
-                ' again with no timeout.
-                If answer = MotorID Then
-                    Waiting_MotorID_Status = Waiting_MotorID_States.SendID
-                    MotorID += 1
-                    If MotorID > IDsettingLastID Then
-                        Waiting_MotorID_Status = Waiting_MotorID_States.EndOfSequence
+        SyncLock StatusLock
+            Select Case Waiting_MotorID_Status
+                Case Waiting_MotorID_States.DoNothing
+                Case Waiting_MotorID_States.SendID
+                    VoiceMessage(a.SelectWithMagnet, MotorID)
+                    RS485_BroadcastSingleByte(TMOT_IDtolerance, IDsettingTolerance)
+                    RS485_BroadcastSingleByte(TMOT_ID, MotorID)
+                    Waiting_MotorID_Status = Waiting_MotorID_States.WaitResponse
+                Case Waiting_MotorID_States.WaitResponse
+                    Dim answer = RS485_ReadSingleByte(MotorID, TMOT_ID)
+                    ' Any other reply keeps the state at WaitResponse, so the same motor is polled
+                    ' again with no timeout.
+                    If answer = MotorID Then
+                        Waiting_MotorID_Status = Waiting_MotorID_States.SendID
+                        MotorID += 1
+                        If MotorID > IDsettingLastID Then
+                            Waiting_MotorID_Status = Waiting_MotorID_States.EndOfSequence
+                        End If
                     End If
-                End If
-        End Select
+            End Select
+        End SyncLock
     End Sub
 
 

@@ -223,7 +223,7 @@ Module TransferFunctions
             ' kept, while lines under "section 1" are skipped. The "section N" line itself matches
             ' no case below and is ignored.
             If SectionSelectorSlot > 0 Then
-                If lx.Length = 2 AndAlso lx(0) = "section" Then ActualSection = CInt(Val(lx(1)))
+                If lx.Length = 2 AndAlso lx(0) = "section" Then ActualSection = StringToInt32(lx(1))
                 If ActualSection <> ActualSectionSlotValue And ActualSection <> 0 Then Continue For
             End If
 
@@ -265,12 +265,11 @@ Module TransferFunctions
                                 TransferData_List.Add(New TransferData(TransferTypes.BufferToSlot, DecodeSlot(lx(4)), LastBufferDevice, AddressIndex, AddressBytes))
                             End If
                         Case Else
-                            ' Any other valid 5-token line starts with its immediate value. Here
-                            ' that value is read with StringToInt32, whereas in 6-token lines it
-                            ' is read with StringToSingle.
+                            ' Any other valid 5-token line starts with its immediate value,
+                            ' read with StringToSingle as in 6-token lines.
                             If ValidLine_ImmediateToSerial(lx) Then
                                 DecodeAddress(lx(4), 4)
-                                TransferData_List.Add(New TransferData(TransferTypes.ImmediateToSerial, -1, DecodeDevice(lx(3)), AddressIndex, AddressBytes, "", StringToInt32(lx(0))))
+                                TransferData_List.Add(New TransferData(TransferTypes.ImmediateToSerial, -1, DecodeDevice(lx(3)), AddressIndex, AddressBytes, "", StringToSingle(lx(0))))
                             End If
                     End Select
                 Case 6

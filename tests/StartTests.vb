@@ -13,6 +13,9 @@ Public Class StartTests
         fo.NumericUpDown_Enable.Value = 40
         fo.NumericUpDown_FirstID.Value = 3
         fo.txt_SerialNumberPassword.Text = "pw"
+        ' The Options window at the screen's left edge, and no settings file yet
+        fo.Left = 0
+        File.Delete(Path.Combine(Windows.Forms.Application.StartupPath, "TelreMex_INI.txt"))
         Save_INI()
         f1.tkbar_Zoom.Value = 100
         f1.tkbar_Transparency.Value = 0
