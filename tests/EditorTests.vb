@@ -103,6 +103,28 @@ Public Class EditorTests
         Assert.Contains(File.ReadAllLines(Path.Combine(Application.StartupPath, "TelreMex_INI.txt")), Function(l) l.StartsWith("CommandsFile=") And l.EndsWith("TestFile1.txt"))
     End Sub
 
+    ''' <summary>
+    ''' SAVE AS with no commands file loaded writes the text under the name given in the dialog.
+    ''' </summary>
+    <Fact>
+    Public Sub SaveAsWithNoCommandsFileWritesTheNewFile()
+        Dim full As String = WriteCommandsFile("SaveAsTest.txt", "x")
+        File.Delete(full)
+        CommandsFileName = ""
+        MyProject.Forms.Form1.RTB.Lines = {"end"}
+        Dim t As New Timer With {.Interval = 300}
+        AddHandler t.Tick, Sub()
+                               t.Stop()
+                               Dim dialog As Form = Application.OpenForms.Cast(Of Form).First(Function(f) f.Text = "Save As")
+                               dialog.Controls.OfType(Of ComboBox).First(Function(c) c.Text = "").Text = "SaveAsTest"
+                               dialog.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                           End Sub
+        t.Start()
+        TextSaveAs()
+        Assert.Equal({"end"}, File.ReadAllLines(full))
+        Assert.Equal(full, CommandsFileName)
+    End Sub
+
     <Fact>
     Public Sub AnOutOfRangeSlotOnFpsOrEnableLinesDoesNothing()
         Dim rtb = MyProject.Forms.Form1.RTB
