@@ -320,9 +320,8 @@ Public Class Form_Options
         DialogOpenFile.DefaultExt = ""
 
         ' The keys are queued before ShowDialog and are processed once the dialog is open and has
-        ' focus. The name's characters that SendKeys reads as keys go in braces; Mono's SendKeys
-        ' takes no parentheses, brackets or braces in braces.
-        System.Windows.Forms.SendKeys.Send("+{TAB}+{TAB}" & System.Text.RegularExpressions.Regex.Replace(DialogOpenFile.FileName, If(Pribevel.OperatingSystemIsWindows, "[+^%~(){}[\]]", "[+^%~]"), "{$0}") & "{TAB}{TAB}")
+        ' focus.
+        System.Windows.Forms.SendKeys.Send("+{TAB}+{TAB}" & SendKeysText(DialogOpenFile.FileName) & "{TAB}{TAB}")
         System.Windows.Forms.SendKeys.Send("{HOME}{END}")
 
         ' Se premuto OK salva il Path e il file scelti 

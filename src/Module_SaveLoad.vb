@@ -428,6 +428,14 @@ Module Module_SaveLoad
         End If
     End Sub
 
+    ''' <summary>
+    ''' The text for SendKeys to type: the characters that it reads as keys go in braces. Mono's
+    ''' SendKeys takes no parentheses, brackets or braces in braces.
+    ''' </summary>
+    Friend Function SendKeysText(ByVal s As String) As String
+        Return System.Text.RegularExpressions.Regex.Replace(s, If(Pribevel.OperatingSystemIsWindows, "[+^%~(){}[\]]", "[+^%~]"), "{$0}")
+    End Function
+
     Friend Sub LoadFileDialog()
         CommandsFileName = FindFileInFolderAndSubfolders(CommandsFileName, Application.StartupPath & "\Files")
         Dim d As New OpenFileDialog
@@ -440,9 +448,8 @@ Module Module_SaveLoad
         d.Filter = "All files (*.*)|*.*"
         d.DefaultExt = ".txt"
         ' SendKeys only queues the keys. They are processed once ShowDialog runs the dialog's
-        ' message loop, so they reach the dialog. The name's characters that SendKeys reads as
-        ' keys go in braces; Mono's SendKeys takes no parentheses, brackets or braces in braces.
-        SendKeys.Send("+{TAB}+{TAB}" & System.Text.RegularExpressions.Regex.Replace(d.FileName, If(Pribevel.OperatingSystemIsWindows, "[+^%~(){}[\]]", "[+^%~]"), "{$0}") & "{TAB}{TAB}")
+        ' message loop, so they reach the dialog.
+        SendKeys.Send("+{TAB}+{TAB}" & SendKeysText(d.FileName) & "{TAB}{TAB}")
         SendKeys.Send("{HOME}{END}")
         Directory.CreateDirectory(d.InitialDirectory)
         If d.ShowDialog = Windows.Forms.DialogResult.OK Then
