@@ -20,7 +20,6 @@ Module Module_RS485
     Private Const INST_SYNC_WRITE As Byte = &H83
     Private Const BROADCAST_ID As Byte = &HFE
 
-    Private Const TMOT_WriteProtection As Byte = 150
     ' Serial number block: 4 bytes of the number (little-endian, unsigned), then 12 bytes of the
     ' password (ASCII, padded with 0), written together from this register.
     Private Const TMOT_SerialNumber As Byte = 160
@@ -65,11 +64,11 @@ Module Module_RS485
     End Sub
 
     Friend Sub RS485_WriteProtectOFF()
-        RS485_BroadcastSingleByte(TMOT_WriteProtection, 0)
+        RS485_BroadcastSingleByte(TMOT_WriteProtection, TMOT_WriteProtectionOFF)
     End Sub
 
     Friend Sub RS485_WriteProtectON()
-        RS485_BroadcastSingleByte(TMOT_WriteProtection, 1)
+        RS485_BroadcastSingleByte(TMOT_WriteProtection, TMOT_WriteProtectionON)
     End Sub
 
     ''' <summary>

@@ -12,9 +12,9 @@ Module Module_SetMultipleID
         [Start] = 200
         EndSequence = 201
     End Enum
-    Private Const TMOT_WriteProtectionON As Byte = 1
-    Private Const TMOT_WriteProtectionOFF As Byte = 0
-    Private Const TMOT_WriteProtection As Byte = 150
+    Friend Const TMOT_WriteProtectionON As Byte = 1
+    Friend Const TMOT_WriteProtectionOFF As Byte = 0
+    Friend Const TMOT_WriteProtection As Byte = 150
     Private Const TMOT_WorkingMode As Byte = 151
 
     Private Const TMOT_ID As Byte = 155
@@ -42,11 +42,9 @@ Module Module_SetMultipleID
         RS485_BroadcastSingleByte(TMOT_WriteProtection, TMOT_WriteProtectionOFF)
         ' Consecutive broadcasts are spaced 50 ms apart on the bus.
         Thread.Sleep(50)
-        ' Working mode 201 followed by 200 matches the EndSequence and Start values of
-        ' MultipleID_Commands.
-        RS485_BroadcastSingleByte(TMOT_WorkingMode, 201)
+        RS485_BroadcastSingleByte(TMOT_WorkingMode, MultipleID_Commands.EndSequence)
         Thread.Sleep(50)
-        RS485_BroadcastSingleByte(TMOT_WorkingMode, 200)
+        RS485_BroadcastSingleByte(TMOT_WorkingMode, MultipleID_Commands.Start)
         Thread.Sleep(50)
         MotorID = IDsettingFirstID
         Waiting_MotorID_Status = Waiting_MotorID_States.SendID
@@ -57,11 +55,11 @@ Module Module_SetMultipleID
         ' The fast thread ends its pass of Test_MotorID_Reply first and then idles, so it neither
         ' polls nor sends an ID while the closing broadcasts are sent.
         SyncLock StatusLock : Waiting_MotorID_Status = Waiting_MotorID_States.DoNothing : End SyncLock
-        RS485_BroadcastSingleByte(TMOT_WorkingMode, 201) ' end 
+        RS485_BroadcastSingleByte(TMOT_WorkingMode, MultipleID_Commands.EndSequence)
         Thread.Sleep(50)
-        RS485_BroadcastSingleByte(TMOT_WorkingMode, 0)
+        RS485_BroadcastSingleByte(TMOT_WorkingMode, MultipleID_Commands.DoNothing)
         Thread.Sleep(50)
-        RS485_BroadcastSingleByte(TMOT_WriteProtection, TMOT_WriteProtectionON) ' write protection ON
+        RS485_BroadcastSingleByte(TMOT_WriteProtection, TMOT_WriteProtectionON)
         Thread.Sleep(50)
         ' Cleared only after the closing broadcasts, so the fast thread does not resume register
         ' exchange while they are sent.
