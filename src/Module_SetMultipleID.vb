@@ -48,7 +48,7 @@ Module Module_SetMultipleID
         Thread.Sleep(50)
         MotorID = IDsettingFirstID
         Waiting_MotorID_Status = Waiting_MotorID_States.SendID
-        VoiceMessage(a.StartOfSelectionProcedure, 0)
+        VoiceMessage(VoiceMessages.StartOfSelectionProcedure, 0)
     End Sub
 
     Friend Sub EndMultipleID_Sequence()
@@ -64,7 +64,7 @@ Module Module_SetMultipleID
         ' Cleared only after the closing broadcasts, so the fast thread does not resume register
         ' exchange while they are sent.
         FastTimer_Calls_MotorID_Reply = False
-        VoiceMessage(a.EndOfSelectionProcedure, 0)
+        VoiceMessage(VoiceMessages.EndOfSelectionProcedure, 0)
         Form_Options.CheckBox_IDsettingSequence.Checked = False
         Form_Options.CheckBox_IDsettingSequence.BackColor = OldSetIDColor
         Form_Options.CheckBox_IDsettingSequence.ForeColor = Color.Black
@@ -93,7 +93,7 @@ Module Module_SetMultipleID
             Select Case Waiting_MotorID_Status
                 Case Waiting_MotorID_States.DoNothing
                 Case Waiting_MotorID_States.SendID
-                    VoiceMessage(a.SelectWithMagnet, MotorID)
+                    VoiceMessage(VoiceMessages.SelectWithMagnet, MotorID)
                     RS485_BroadcastSingleByte(TMOT_IDtolerance, IDsettingTolerance)
                     RS485_BroadcastSingleByte(TMOT_ID, MotorID)
                     Waiting_MotorID_Status = Waiting_MotorID_States.WaitResponse
