@@ -41,7 +41,7 @@ Public Class Form_Input
         SelectedInput = "Select"
         Me.Close()
     End Sub
-    Private Sub chk_OpenFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_OpenDocsFolder.Click
+    Private Sub chk_OpenDocsFolder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_OpenDocsFolder.Click
         SelectedInput = "OpenFolder"
         Me.Close()
     End Sub

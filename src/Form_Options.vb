@@ -55,7 +55,7 @@ Public Class Form_Options
 
     End Sub
 
-    Private Sub GroupBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox1.Click, GroupBox2.Click, GroupBox3.Click, groupbox4.Click, GroupBox5.Click
+    Private Sub GroupBox_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox1.Click, GroupBox2.Click, GroupBox3.Click, GroupBox4.Click, GroupBox5.Click
         Dim gbox As GroupBox = DirectCast(sender, GroupBox)
         ' Only clicks in the top 20 pixels, the caption strip, fold or unfold a panel.
         If gbox.PointToClient(MousePosition).Y > 20 Then Exit Sub
@@ -383,7 +383,7 @@ Public Class Form_Options
         My.Computer.Audio.Play(My.Resources.success, AudioPlayMode.Background)
     End Sub
 
-    Private Sub chk_SendResetCommand_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chk_SendResetCommand.Click
+    Private Sub chk_SendResetCommand_Click(sender As System.Object, e As System.EventArgs) Handles chk_SendResetCommand.Click
         Dim C1 As Color = chk_SendResetCommand.BackColor
         chk_SendResetCommand.BackColor = Color.Orange
         ' Write protection is turned off only around the reset.
