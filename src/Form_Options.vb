@@ -395,7 +395,7 @@ Public Class Form_Options
     End Sub
 
     Friend Sub WriteLineToTextBox(ByVal line As String)
-        TextBox1.Text &= line.ToString & vbCrLf
+        TextBox1.Text &= line & vbCrLf
         ' Placing the caret before the trailing CRLF makes ScrollToCaret show the last line.
         TextBox1.SelectionStart = TextBox1.Text.Length - 2
         TextBox1.ScrollToCaret()
@@ -497,7 +497,7 @@ Public Class Form_Options
 
         chk_WriteSerialNumber.BackColor = Color.Orange
         RS485_WriteProtectOFF()
-        RS485_WriteSerialNumber(Val(NumericUpDown_SerialNumber.Value), txt_SerialNumberPassword.Text)
+        RS485_WriteSerialNumber(NumericUpDown_SerialNumber.Value, txt_SerialNumberPassword.Text)
         RS485_WriteProtectON()
         ' The number advances only after the write, ready for the next device.
         NumericUpDown_SerialNumber.Value += 1

@@ -235,7 +235,7 @@ Module Module_RichTextBox
     ' Baud rates list
     Friend Function ValidLine_BaudRates(ByVal sa() As String) As Boolean
         ' baud_rates    31k  250k 500k 461.5k  1m  1.4375m  2.5m  
-        Dim sb() As String = sa(1).Split(CChar(" "))
+        Dim sb() As String = sa(1).Split(" "c)
         ' Splitting on single spaces turns double spaces into empty items, and those must pass
         ' ValidBaudRate too.
         For i As Integer = 0 To sb.Length - 1
@@ -245,7 +245,7 @@ Module Module_RichTextBox
     End Function
     Friend Function GetBaudRatesArray(ByVal sa() As String) As Integer()
         ' baud_rates    31k  250k 500k 461.5k  1m  1.4375m  2.5m  
-        Dim sb() As String = sa(1).Split(CChar(" "))
+        Dim sb() As String = sa(1).Split(" "c)
         ' One entry per token, in the order written.
         Dim sc(sb.Length - 1) As Integer
         For i As Integer = 0 To sb.Length - 1
@@ -320,7 +320,7 @@ Module Module_RichTextBox
     Friend Function DecodeAddress(ByVal s As String, ByVal MaxBytes As Integer) As Boolean
         ' decode address like  9-12 
         ' separate by dash
-        Dim sa() As String = s.Split(CChar("-"))
+        Dim sa() As String = s.Split("-"c)
         ' must be two integers
         If sa.Length <> 2 Then Return False
 

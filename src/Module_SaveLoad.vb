@@ -35,8 +35,7 @@ Module Module_SaveLoad
         Do While s.Contains("  ")
             s = s.Replace("  ", " ")
         Loop
-        Dim t = s.Trim
-        Return t
+        Return s.Trim
     End Function
     ' ========================================================================================
     '   FOLDERS AND FILES MANAGE

@@ -55,20 +55,9 @@ Module Module_Speech
     End Sub
 
     Private Function GetLanguageName(ByVal v As InstalledVoice) As String
-        Dim result As String
-        Dim s As String
-        Dim aa As String
-        Dim aL() As String
-        Dim aR As String
-
-        s = v.VoiceInfo.Culture.EnglishName
-        aa = s
         ' Keeps only the text before "(". Example: "English (United States)" becomes "English",
         ' padded to 8 characters, giving "English Female".
-        aL = aa.Split("("c)
-        aR = aL(0).Trim
-        result = aR.PadRight(8) + v.VoiceInfo.Gender.ToString
-        Return result
+        Return v.VoiceInfo.Culture.EnglishName.Split("("c)(0).Trim.PadRight(8) + v.VoiceInfo.Gender.ToString
     End Function
 
     Friend Function TTS_GetVoiceLanguage() As String

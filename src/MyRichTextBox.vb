@@ -77,7 +77,6 @@ Public Class MyRichTextBox
     ''' </summary>
     Friend Function LineColor(ByVal line As String) As Color
         Dim lx() As String = Tokenize(line)
-        Dim sa() As String = lx
         Dim valid As Boolean = False
         Dim settings As Boolean = True
         Select Case lx.Length

@@ -152,7 +152,7 @@ Module TransferFunctions
         DisableReturnPackets = False     ' possible override of driver parameter
         ' ReDim without Preserve sets every factor and mirror value back to 0 before the lines
         ' are read, and the loop time goes back to its default.
-        ReDim StepsPerUnits_Send(256)
+        ReDim StepsPerUnits_Send(255)
         ReDim StepsPerUnits_Receive(255)
         ReDim MirrorValues(255)
         LoopTimeMillisec = 1
@@ -214,8 +214,7 @@ Module TransferFunctions
 
         For Each l As String In la
 
-            str = l
-            str = ReplaceMultipleSpacesAndTabAndTrim(str).ToLower
+            str = ReplaceMultipleSpacesAndTabAndTrim(l).ToLower
             Form1.RTB.RemoveComments(str)
             lx = str.Split(" "c)
 
