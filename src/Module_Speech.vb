@@ -41,17 +41,17 @@ Module Module_Speech
 
     ' put the voices in a ComboBox
     Friend Sub TTS_InstalledVoiceNames_ToCombo(ByVal cmb As ComboBox)
-        Dim aR As String = ""
+        Dim names As String = ""
         For Each v As InstalledVoice In TTS.GetInstalledVoices
             ' One line per voice. Trim drops the trailing vbLf so Split adds no empty last item.
             ' With no installed voices, one empty item follows "No voice".
-            aR &= GetLanguageName(v) & vbLf
+            names &= GetLanguageName(v) & vbLf
         Next
-        aR = aR.Replace(vbCr, "").Trim
-        Dim aa() As String = aR.Split(vbLf.ToCharArray)
+        names = names.Replace(vbCr, "").Trim
+        Dim items() As String = names.Split(vbLf.ToCharArray)
         cmb.Items.Clear()
         cmb.Items.Add("No voice")
-        cmb.Items.AddRange(aa)
+        cmb.Items.AddRange(items)
     End Sub
 
     Private Function GetLanguageName(ByVal v As InstalledVoice) As String
@@ -75,8 +75,7 @@ Module Module_Speech
         VoiceIndex = index
         TTS_StopAsyncSpeak()
         ' An index outside 1..count leaves the previously selected voice active.
-        If VoiceIndex < 1 Or VoiceIndex > TTS.GetInstalledVoices().Count Then
-        Else
+        If VoiceIndex >= 1 And VoiceIndex <= TTS.GetInstalledVoices().Count Then
             TTS.SelectVoice(TTS.GetInstalledVoices()(VoiceIndex - 1).VoiceInfo.Name)
         End If
     End Sub
@@ -92,7 +91,7 @@ Module Module_Speech
         TTS.SpeakAsync(text)
     End Sub
 
-    ' Call this if speech is asynchronous and you wan to cancel it
+    ' Call this if speech is asynchronous and you want to cancel it
     Friend Sub TTS_StopAsyncSpeak()
         ' Busy-waits in 10 ms steps, with no timeout, until the synthesizer reports Ready. This is
         ' so that voice changes and Dispose run only after speech has ended.

@@ -12,7 +12,7 @@ Module TransferFunctions
     ' NOTES ABOUT MOTORS SOFTWARE
     ' -----------------------------------------------------------------
     '
-    '      They have different StesPerUnit for send and receive
+    '      They have different StepsPerUnit for send and receive
     '      because the data returned by the motors is in units different
     '      from the units used by commands.
     '
@@ -356,13 +356,13 @@ EXIT_READ_LIST:
                             End If
                         End If
 
-                    Case TransferTypes.Action                     ' Any command having a "immediate" as data, sended only one time
+                    Case TransferTypes.Action
                         RS485_ActionCommand()
 
-                    Case TransferTypes.Sync                         ' Any command having a "immediate" as data, sended only one time
+                    Case TransferTypes.Sync
                         RS485_SyncCommand()
 
-                    Case TransferTypes.ImmediateToSerial                         ' Any command having a "immediate" as data, sended only one time
+                    Case TransferTypes.ImmediateToSerial            ' Any command having an "immediate" as data, sent only once
                         ' Executed stays True until ReinitTransferLists creates new rows. After a
                         ' reparse or a section change, immediate values are sent again.
                         If tdRow.Executed = False Then
