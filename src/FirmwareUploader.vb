@@ -13,7 +13,7 @@ Module FirmwareUploader
     Friend PageWritingTimeMS As Integer
     Friend Const PageSize As Integer = 128
     ' WriteFirmware opens the port at this speed, the one of the boot loaders.
-    Private Const UploadBaudRate As Integer = 115200
+    Friend Const UploadBaudRate As Integer = 115200
 
     Friend Sub FirmwareUpload()
         Form_Options.WriteLineToTextBox("Firmware file: " & FirmwareFilePathAndName)

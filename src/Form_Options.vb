@@ -368,7 +368,7 @@ Public Class Form_Options
         Connected = ConnectionEnabled
         ConnectionEnabled = False
         Form1.UpdateConnectionState()
-        COM_Open(Form1.cmb_ComPort.Text, 115200)
+        COM_Open(Form1.cmb_ComPort.Text, FirmwareUploader.UploadBaudRate)
         FirmwareUploader.FirmwareUpload()
         COM_Close()
         ConnectionEnabled = Connected
