@@ -26,7 +26,7 @@ Public Class Form_Options
         Me.BringToFront()
     End Sub
 
-    Private Sub Form_OptionsFormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub Form_Options_FormClosing(sender As System.Object, e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         Me.Hide()
         ' Hiding and cancelling keeps the same instance for reuse. Only a Windows shutdown really
         ' closes it.
@@ -345,8 +345,8 @@ Public Class Form_Options
 
     Private Sub WriteFirmware()
         FirmwareUploader.PageWritingTimeMS = MillisecFromTrackBarSpeedValue()
-        Dim C2 As Color = GroupBox3.BackColor
-        Dim C1 As Color = chk_WriteFirmware.BackColor
+        Dim OldGroupBoxColor As Color = GroupBox3.BackColor
+        Dim OldCheckBoxColor As Color = chk_WriteFirmware.BackColor
         Dim Connected As Boolean
         Dim Label_CheckBoxContent As String = chk_WriteFirmware.Text
         chk_WriteFirmware.Text = "WRITING FIRMWARE"
@@ -377,21 +377,21 @@ Public Class Form_Options
         ProgressBar1.Value = 0
         chk_WriteFirmware.Text = Label_CheckBoxContent
         chk_WriteFirmware.ForeColor = Color.Black
-        chk_WriteFirmware.BackColor = C1
-        GroupBox3.BackColor = C2
+        chk_WriteFirmware.BackColor = OldCheckBoxColor
+        GroupBox3.BackColor = OldGroupBoxColor
         chk_WriteFirmware.Checked = False
         My.Computer.Audio.Play(My.Resources.success, AudioPlayMode.Background)
     End Sub
 
     Private Sub chk_SendResetCommand_Click(sender As System.Object, e As System.EventArgs) Handles chk_SendResetCommand.Click
-        Dim C1 As Color = chk_SendResetCommand.BackColor
+        Dim OldColor As Color = chk_SendResetCommand.BackColor
         chk_SendResetCommand.BackColor = Color.Orange
         ' Write protection is turned off only around the reset.
         RS485_WriteProtectOFF()
         RS485_ResetMicro()
         RS485_WriteProtectON()
         chk_SendResetCommand.Checked = False
-        chk_SendResetCommand.BackColor = C1
+        chk_SendResetCommand.BackColor = OldColor
     End Sub
 
     Friend Sub WriteLineToTextBox(ByVal line As String)
@@ -493,7 +493,7 @@ Public Class Form_Options
 
 
     Private Sub chk_WriteSerialNumber_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_WriteSerialNumber.Click
-        Dim C As Color = chk_WriteSerialNumber.BackColor
+        Dim OldColor As Color = chk_WriteSerialNumber.BackColor
 
         chk_WriteSerialNumber.BackColor = Color.Orange
         RS485_WriteProtectOFF()
@@ -506,7 +506,7 @@ Public Class Form_Options
         My.Computer.Audio.Play(My.Resources.success, AudioPlayMode.Background)
 
         chk_WriteSerialNumber.Checked = False
-        chk_WriteSerialNumber.BackColor = C
+        chk_WriteSerialNumber.BackColor = OldColor
 
     End Sub
 

@@ -91,43 +91,43 @@ Module Module_SaveLoad
         GetMaxScreenBounds()
         EnsureFormCompletelyVisible(f)
     End Sub
-    Dim SB As Rectangle
+    Dim ScreenBounds As Rectangle
     Private Sub GetMaxScreenBounds()
         For Each scr As Screen In Screen.AllScreens
             ' The working areas of all monitors are merged into one rectangle that holds every
             ' screen.
-            SB = Rectangle.Union(SB, scr.WorkingArea)
+            ScreenBounds = Rectangle.Union(ScreenBounds, scr.WorkingArea)
         Next
     End Sub
     Friend Sub EnsureFormCompletelyVisible(ByVal frm As Form)
         With frm
-            .Width = Math.Min(.Width, SB.Width)
-            .Height = Math.Min(.Height, SB.Height)
+            .Width = Math.Min(.Width, ScreenBounds.Width)
+            .Height = Math.Min(.Height, ScreenBounds.Height)
             ' Applied after the shrink, so a form is never smaller than 32 x 24 pixels, even if
             ' the screen bounds are smaller.
             .Width = Math.Max(.Width, 32)
             .Height = Math.Max(.Height, 24)
             ' Right and bottom edges are pulled inside first, then left and top. The later Max
             ' wins, so the top-left corner always stays on screen.
-            .Left = Math.Min(.Left, SB.Right - .Width)
-            .Top = Math.Min(.Top, SB.Bottom - .Height)
-            .Left = Math.Max(.Left, SB.Left)
-            .Top = Math.Max(.Top, SB.Top)
+            .Left = Math.Min(.Left, ScreenBounds.Right - .Width)
+            .Top = Math.Min(.Top, ScreenBounds.Bottom - .Height)
+            .Left = Math.Max(.Left, ScreenBounds.Left)
+            .Top = Math.Max(.Top, ScreenBounds.Top)
         End With
     End Sub
     Private Sub EnsureFormVisible(ByVal frm As Form)
         With frm
-            .Width = Math.Min(.Width, SB.Width)
-            .Height = Math.Min(.Height, SB.Height)
+            .Width = Math.Min(.Width, ScreenBounds.Width)
+            .Height = Math.Min(.Height, ScreenBounds.Height)
             .Width = Math.Max(.Width, 32)
             .Height = Math.Max(.Height, 24)
             ' Keeps at least 200 pixels of the width and 150 of the height reachable. For example,
             ' with Width 800 and bounds starting at 0, Left may go as low as -600 but no higher
             ' than Right - 200.
-            .Left = Math.Min(.Left, SB.Right - 200)
-            .Top = Math.Min(.Top, SB.Bottom - 150)
-            .Left = Math.Max(.Left, SB.Left + 200 - .Width)
-            .Top = Math.Max(.Top, SB.Top)
+            .Left = Math.Min(.Left, ScreenBounds.Right - 200)
+            .Top = Math.Min(.Top, ScreenBounds.Bottom - 150)
+            .Left = Math.Max(.Left, ScreenBounds.Left + 200 - .Width)
+            .Top = Math.Max(.Top, ScreenBounds.Top)
         End With
     End Sub
     ''' <summary>

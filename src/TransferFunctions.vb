@@ -186,9 +186,9 @@ Module TransferFunctions
                             End If
                         Case "mirror"
                             If IsNumeric(lx(1)) And IsNumeric(lx(2)) Then
-                                Dim b As Integer = StringToInt32(lx(1))
-                                If b >= 0 And b <= 255 Then
-                                    MirrorValues(b) = CSng(Val(lx(2)))
+                                Dim adr As Integer = StringToInt32(lx(1))
+                                If adr >= 0 And adr <= 255 Then
+                                    MirrorValues(adr) = CSng(Val(lx(2)))
                                 End If
                             End If
                     End Select
